@@ -48,11 +48,15 @@ namespace HelloFish.Tests
 
         public void Port(string inputs) => File.WriteAllText(Path.Combine(folder, "COM4"), inputs);
 
-        public void WaitFor(string line)
+        // Waits for the prompt, sees that no lamp is switched while I3 reads 0, then presses I3.
+        public void PressI3(string prompt)
         {
-            for (int i = 0; i < 200 && !Output.Contains(line); i++)
+            for (int i = 0; i < 200 && !Output.Contains(prompt); i++)
                 Thread.Sleep(50);
-            Assert.Contains(line, Output);
+            Assert.Contains(prompt, Output);
+            Thread.Sleep(500);
+            Assert.Empty(Errors);
+            Port("I3=1\n");
         }
 
         public int Exit()

@@ -1,5 +1,4 @@
 using System.Linq;
-using System.Threading;
 using Xunit;
 
 namespace HelloFish.Tests
@@ -10,10 +9,7 @@ namespace HelloFish.Tests
         public void BlinksTenTimesOnceI3IsPressed()
         {
             using var run = new ProgramRun("ftMscLibHello", "I3=0\n");
-            run.WaitFor("--- Zum Blinken : I3-Taster ---");
-            Thread.Sleep(500);
-            Assert.Empty(run.Errors);
-            run.Port("I3=1\n");
+            run.PressI3("--- Zum Blinken : I3-Taster ---");
             Assert.Equal(0, run.Exit());
             Assert.Equal(new[] { "HelloftMscLib-Test an COM4 gestartet", "--- Zum Blinken : I3-Taster ---",
                 "Bei der Arbeit", "Das war's", "--- FINIS : Enter-Taste ---" }, run.Output);
@@ -36,10 +32,7 @@ namespace HelloFish.Tests
         public void BlinksTenTimesOnceI3IsPressed()
         {
             using var run = new ProgramRun("HelloFish50CS", "I3=0\n");
-            run.WaitFor("--- Zum Blinken : I3-Taster");
-            Thread.Sleep(500);
-            Assert.Empty(run.Errors);
-            run.Port("I3=1\n");
+            run.PressI3("--- Zum Blinken : I3-Taster");
             Assert.Equal(0, run.Exit());
             Assert.Equal(new[] { "HelloFish50-Test an COM4 gestartet", "--- Zum Blinken : I3-Taster",
                 "Bei der Arbeit", "Das war's", "--- FINIS : Enter-Taste ---" }, run.Output);

@@ -3,10 +3,7 @@ Public Class HelloFish50Tests
     <Fact>
     Public Sub BlinksTenTimesOnceI3IsPressed()
         Using run As New ProgramRun("I3=0" & vbLf)
-            run.WaitFor("--- Zum Blinken : I3-Taster")
-            Thread.Sleep(500)
-            Assert.Empty(run.Errors)
-            run.Port("I3=1" & vbLf)
+            run.PressI3("--- Zum Blinken : I3-Taster")
             Assert.Equal(0, run.Exit())
             Dim rounds = Enumerable.Range(1, 10).Select(Function(i) "Runde : " & i)
             Dim output = {"HelloFish50-Test an COM4 gestartet", "--- Zum Blinken : I3-Taster", "Bei der Arbeit"}.

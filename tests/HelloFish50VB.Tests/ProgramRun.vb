@@ -57,12 +57,18 @@ NotInheritable Class ProgramRun
         File.WriteAllText(Path.Combine(folder, "COM4"), inputs)
     End Sub
 
-    Public Sub WaitFor(line As String)
+    ''' <summary>
+    ''' Waits for the prompt, sees that no lamp is switched while I3 reads 0, then presses I3.
+    ''' </summary>
+    Public Sub PressI3(prompt As String)
         For i = 1 To 200
-            If Output.Contains(line) Then Exit For
+            If Output.Contains(prompt) Then Exit For
             Thread.Sleep(50)
         Next
-        Assert.Contains(line, Output)
+        Assert.Contains(prompt, Output)
+        Thread.Sleep(500)
+        Assert.Empty(Errors)
+        Port("I3=1" & vbLf)
     End Sub
 
     Public Function [Exit]() As Integer
