@@ -15,7 +15,7 @@ namespace ftMscLibHello
 
         static void Main(string[] args)
         {
-            short textInit = 0;
+            short tasterWert = 0;
             bool overrun = false;
 
             Console.WriteLine("HelloftMscLib-Test an COM4 gestartet");
@@ -35,13 +35,13 @@ namespace ftMscLibHello
             Console.WriteLine("--- Zum Blinken : I3-Taster ---");
             do
             {
-                ftMscLib.GetInIOValue(ftHandle, ctxMain, Taster, ref textInit, ref overrun);
+                ftMscLib.GetInIOValue(ftHandle, ctxMain, Taster, ref tasterWert, ref overrun);
                 System.Threading.Thread.Sleep(txWarten);
-            } while (textInit == 0);
+            } while (tasterWert == 0);
 
             Console.WriteLine("Bei der Arbeit");
 
-            for (int fuesicus = 0; fuesicus < 10; fuesicus++)
+            for (int i = 0; i < 10; i++)
             {
                 ftMscLib.SetOutPwmValues(ftHandle, ctxMain, LampeRot, 512);
                 ftMscLib.SetOutPwmValues(ftHandle, ctxMain, LampeGruen, 0);
