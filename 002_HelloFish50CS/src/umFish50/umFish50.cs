@@ -4,7 +4,7 @@ namespace umFish50
 {
     public class umFish50
     {
-        public const uint ctxError = 3758145537;
+        public const uint ctxError = 0xE000C001;
         public const int ctxOff = 0, ctxOn = 1, ctxLeft = 1, ctxRight = 2;
         public const int ctxFull = 512, ctxHalf = 444;
         public const int ctxMain = 0, ctxExt1 = 1;
